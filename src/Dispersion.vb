@@ -38,7 +38,7 @@ Public Class Dispersion
         St = 100
         ' PI holds 2π here, so kh is 2π·d over the deep-water wavelength gT²/2π, i.e. k0·d.
         ' Example: d = 10, T = 10 gives kh ≈ 0.403.
-        kh = ((PI * d) / ((9.8 * T * T) / (2 * PI)))
+        kh = ((PI * d) / ((9.8 * Me.T * Me.T) / PI))
         ' f starts above the tolerance so each loop runs at least once.
         f = 10
         w = 0.00001
@@ -71,8 +71,8 @@ Public Class Dispersion
             Loop
         End If
         xo = t
-        L = 2 * PI * d / xo             'excel  /kh(x,kho,xo)=L(L0,x,xo,ux,ho)
-        C = 2 * PI * d / T / xo         'excel  /kh(x,kho,xo)=C(L0,x,xo,ux,ho)*T
+        L = PI * d / xo             'excel  /kh(x,kho,xo)=L(L0,x,xo,ux,ho)
+        C = PI * d / Me.T / xo         'excel  /kh(x,kho,xo)=C(L0,x,xo,ux,ho)*T
         Sh = Math.Sinh(2 * xo)
         Cg = C / 2.0F * (1 + (2 * xo / Sh)) 'excel '/kh(x,kho,xo)=Cg(x,xo,ux,ho)
         '/L(L0,x,xo,ux,ho)=k(x,xo,ho)
@@ -192,6 +192,7 @@ Public Class Dispersion
         Dim disZ As Double
         Dim kd As Double
         Dim kx As Double
+        kx = k * x
         kd = k * d
         wt = 6.283185307179586 / T * time
         w = 6.283185307179586 / T
