@@ -99,8 +99,8 @@ Public Class Dispersion
         retZ = CInt(z * ratioV)
     End Sub
     '---------------------------------------
-    '    posX(t,iX,0)=H1*[-cosh(k(z+d)]/(2*cosh(kd))*sin(kx-wt)+H2*[-cosh(k(z+d)]/(2*cosh(kd))*sin(kx+wt)
-    '    posZ(t,iX,0)=H1*[sinh(k(z+d)]/(2*cosh(kd))*cos(kx-wt)+H2*[sinh(k(z+d)]/(2*cosh(kd))*cos(kx+wt)
+    '    posX(t,iX,0)=H1*[-cosh(k(z+d)]/(2*sinh(kd))*sin(kx-wt)+H2*[-cosh(k(z+d)]/(2*sinh(kd))*sin(kx+wt)
+    '    posZ(t,iX,0)=H1*[sinh(k(z+d)]/(2*sinh(kd))*cos(kx-wt)+H2*[sinh(k(z+d)]/(2*sinh(kd))*cos(kx+wt)
     Sub GetPos(ByVal time As Double, ByVal x As Double, ByVal z As Double, _
                 ByVal H1 As Double, ByVal H2 As Double, ByVal T As Double)
 
@@ -127,16 +127,16 @@ Public Class Dispersion
         Sh_kd = Math.Sinh(kd)
         Ch_kd = Math.Cosh(kd)
 
-        posX = -H1 / 2 * Ch / Ch_kd * Math.Sin(kx - wt) + (-H2 / 2 * Ch / Ch_kd * Math.Sin(kx + wt))
-        posZ = +H1 / 2 * Sh / Ch_kd * Math.Cos(kx - wt) + +H2 / 2 * Sh / Ch_kd * Math.Cos(kx + wt)
+        posX = -H1 / 2 * Ch / Sh_kd * Math.Sin(kx - wt) + (-H2 / 2 * Ch / Sh_kd * Math.Sin(kx + wt))
+        posZ = +H1 / 2 * Sh / Sh_kd * Math.Cos(kx - wt) + +H2 / 2 * Sh / Sh_kd * Math.Cos(kx + wt)
         ' CInt rounds to the nearest whole number, so motions under 0.5 units come back as 0.
         retPos.X = CInt(posX)
         retPos.Y = CInt(posZ)
 
     End Sub
     '----------------------------------------------------
-    'velX(t,iX,0)=H1*w/2*cosh(k(z+d))/sinh(kd)*cos(kx-wt)+H2*w/2*cosh(k(z+d))/sinh(kd)*cos(kx+wt)
-    'velZ(t,iX,0)=H1*w/2*sinh(k(z+d))/sinh(kd)*sin(kx-wt)+H2*w/2*sinh(k(z+d))/sinh(kd)*sin(kx+wt)
+    'velX(t,iX,0)=H1*w/2*cosh(k(z+d))/sinh(kd)*cos(kx-wt)-H2*w/2*cosh(k(z+d))/sinh(kd)*cos(kx+wt)
+    'velZ(t,iX,0)=H1*w/2*sinh(k(z+d))/sinh(kd)*sin(kx-wt)-H2*w/2*sinh(k(z+d))/sinh(kd)*sin(kx+wt)
     Sub GetVector(ByVal time As Double, ByVal x As Double, ByVal z As Double, _
                     ByVal H1 As Double, ByVal H2 As Double, ByVal T As Double)
 
@@ -164,17 +164,17 @@ Public Class Dispersion
         Sh_kd = Math.Sinh(kd)
         Ch_kd = Math.Cosh(kd)
 
-        velX = H1 / 2 * w * Ch / Sh_kd * Math.Cos(kx - wt) + H2 / 2 * w * Ch / Sh_kd * Math.Cos(kx + wt)
-        velZ = H1 / 2 * w * Sh / Sh_kd * Math.Sin(kx - wt) + H2 / 2 * w * Sh / Sh_kd * Math.Sin(kx + wt)
+        velX = H1 / 2 * w * Ch / Sh_kd * Math.Cos(kx - wt) - H2 / 2 * w * Ch / Sh_kd * Math.Cos(kx + wt)
+        velZ = H1 / 2 * w * Sh / Sh_kd * Math.Sin(kx - wt) - H2 / 2 * w * Sh / Sh_kd * Math.Sin(kx + wt)
         Vector.X = CInt(velX)
         Vector.Y = CInt(velZ)
 
     End Sub
     '   ---------------------------------------------------------------------------
     '   oval_trace
-    'velX(t,iX,0)=H1*w/2*cosh(k(z+d))/sinh(kd)*cos(kx-wt)+
+    'velX(t,iX,0)=H1*w/2*cosh(k(z+d))/sinh(kd)*cos(kx-wt)-
     '  H2*w/2*cosh(k(z+d))/sinh(kd)*cos(kx+wt)
-    'velZ(t,iX,0)=H1*w/2*sinh(k(z+d))/sinh(kd)*sin(kx-wt)+
+    'velZ(t,iX,0)=H1*w/2*sinh(k(z+d))/sinh(kd)*sin(kx-wt)-
     '  H2*w/2*sinh(k(z+d))/sinh(kd)*sin(kx+wt)
     'dx(t,iX,0)=velX(t,iX,0)*dt
     'dz(t,iX,0)=velZ(t,iX,0)*dt
@@ -200,8 +200,8 @@ Public Class Dispersion
         Sh = Math.Sinh(k * (z + d))
         Sh_kd = Math.Sinh(kd)
         Ch_kd = Math.Cosh(kd)
-        velX = H1 / 2 * w * Ch / Sh_kd * Math.Cos(kx - wt) + H2 / 2 * w * Ch / Sh_kd * Math.Cos(kx + wt)
-        velZ = H1 / 2 * w * Sh / Sh_kd * Math.Sin(kx - wt) + +H2 / 2 * w * Sh / Sh_kd * Math.Sin(kx + wt)
+        velX = H1 / 2 * w * Ch / Sh_kd * Math.Cos(kx - wt) - H2 / 2 * w * Ch / Sh_kd * Math.Cos(kx + wt)
+        velZ = H1 / 2 * w * Sh / Sh_kd * Math.Sin(kx - wt) - H2 / 2 * w * Sh / Sh_kd * Math.Sin(kx + wt)
         disX = velX * time
         disZ = velZ * time
         Cpt.X = CInt(disX)
