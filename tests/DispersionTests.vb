@@ -47,9 +47,9 @@ Public Class DispersionTests
     <Fact>
     Public Sub GetZGivesTheSurfaceOfBothWaves()
         Dim wave = Solved()
-        Dim kx = K * 20 * 0.5, wt = Omega * 2.5
+        Dim surfaceKx = K * 20 * 0.5, surfaceWt = Omega * 2.5
         wave.GetZ(2.5, 20, 0.5, 100, 2, 1, Period)
-        Assert.Equal(CInt((Math.Cos(kx - wt) + Math.Cos(kx + wt) / 2) * 100), wave.retZ)
+        Assert.Equal(CInt((Math.Cos(surfaceKx - surfaceWt) + Math.Cos(surfaceKx + surfaceWt) / 2) * 100), wave.retZ)
     End Sub
 
     ' ξ = −H/2·cosh(k(z+d))/sinh(kd)·sin(kx ∓ ωt), ζ = H/2·sinh(k(z+d))/sinh(kd)·cos(kx ∓ ωt);
