@@ -27,7 +27,7 @@ Public Class Dispersion
     End Sub
     Sub Newton()
         Dim a As Double
-        Dim PI As Double = 6.283185307179586
+        Dim TwoPI As Double = 6.283185307179586
         Dim f As Double
         Dim fd As Double
         Dim w As Double
@@ -36,9 +36,9 @@ Public Class Dispersion
         Dim kh As Double
         Dim Ch, Sh, xo As Double
         St = 100
-        ' PI holds 2π here, so kh is 2π·d over the deep-water wavelength gT²/2π, i.e. k0·d.
+        ' TwoPI holds 2π here, so kh is 2π·d over the deep-water wavelength gT²/2π, i.e. k0·d.
         ' Example: d = 10, T = 10 gives kh ≈ 0.403.
-        kh = ((PI * d) / ((9.8 * Me.T * Me.T) / PI))
+        kh = ((TwoPI * d) / ((9.8 * Me.T * Me.T) / TwoPI))
         ' f starts above the tolerance so each loop runs at least once.
         f = 10
         w = 0.00001
@@ -71,8 +71,8 @@ Public Class Dispersion
             Loop
         End If
         xo = t
-        L = PI * d / xo             'excel  /kh(x,kho,xo)=L(L0,x,xo,ux,ho)
-        C = PI * d / Me.T / xo         'excel  /kh(x,kho,xo)=C(L0,x,xo,ux,ho)*T
+        L = TwoPI * d / xo             'excel  /kh(x,kho,xo)=L(L0,x,xo,ux,ho)
+        C = TwoPI * d / Me.T / xo         'excel  /kh(x,kho,xo)=C(L0,x,xo,ux,ho)*T
         Sh = Math.Sinh(2 * xo)
         Cg = C / 2.0F * (1 + (2 * xo / Sh)) 'excel '/kh(x,kho,xo)=Cg(x,xo,ux,ho)
         '/L(L0,x,xo,ux,ho)=k(x,xo,ho)
