@@ -91,7 +91,7 @@ Public Class Dispersion
         Dim wt As Double
         Dim w As Double
         kx = x * ratioH
-        w = 6.283185307179586 / T
+        w = Math.Tau / T
         wt = w * time
         ' H1 runs toward +x and H2 toward −x. With H1 = H2 = H this is the standing wave
         ' H·cos(kx)·cos(wt).
@@ -118,7 +118,7 @@ Public Class Dispersion
 
         kx = k * x
         kd = k * d
-        w = 6.283185307179586 / T
+        w = Math.Tau / T
         wt = w * time
         ' z is measured up from the still surface. At the bed z = −d, so Sh is 0 and vertical
         ' motion vanishes.
@@ -154,7 +154,7 @@ Public Class Dispersion
         Dim Sh_kd As Double
         Dim Ch_kd As Double
 
-        w = 6.283185307179586 / T
+        w = Math.Tau / T
         kx = k * x
         kd = k * d
         wt = w * time
@@ -194,8 +194,8 @@ Public Class Dispersion
         Dim kx As Double
         kx = k * x
         kd = k * d
-        wt = 6.283185307179586 / T * time
-        w = 6.283185307179586 / T
+        wt = Math.Tau / T * time
+        w = Math.Tau / T
         Ch = Math.Cosh(k * (z + d))
         Sh = Math.Sinh(k * (z + d))
         Sh_kd = Math.Sinh(kd)
