@@ -127,8 +127,8 @@ Public Class Dispersion
         Sh_kd = Math.Sinh(kd)
         Ch_kd = Math.Cosh(kd)
 
-        posX = -H1 / 2 * Ch / Sh_kd * Math.Sin(kx - wt) + (-H2 / 2 * Ch / Sh_kd * Math.Sin(kx + wt))
-        posZ = +H1 / 2 * Sh / Sh_kd * Math.Cos(kx - wt) + +H2 / 2 * Sh / Sh_kd * Math.Cos(kx + wt)
+        posX = -H1 / 2 * Ch / Sh_kd * Math.Sin(kx - wt) - H2 / 2 * Ch / Sh_kd * Math.Sin(kx + wt)
+        posZ = H1 / 2 * Sh / Sh_kd * Math.Cos(kx - wt) + H2 / 2 * Sh / Sh_kd * Math.Cos(kx + wt)
         ' CInt rounds to the nearest whole number, so motions under 0.5 units come back as 0.
         retPos.X = CInt(posX)
         retPos.Y = CInt(posZ)
